@@ -355,6 +355,17 @@ Public Class MainForm
 
     End Sub
 
+    Private Sub MainForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+
+        ' 左ボタンが押されていないときは何もしない
+        If ((e.Button And MouseButtons.Left) =
+            MouseButtons.Left) Then
+
+            ' 押された位置をクライアント座標で記憶する
+            mousePoint = New Point(e.X, e.Y)
+        End If
+    End Sub
+
     ''' <summary>
     ''' Dragging with the left button moves the form by the cursor's offset from mousePoint in
     ''' client coordinates.
