@@ -60,9 +60,9 @@ Public Class MainForm
         ViewStat = 0
 
         ' Sized to the decimal and hex grid. The last dot starts at x = 5*14 + 5*2 = 80 and y = 19
-        ' + 8*2 = 35, and a 1x1 DrawRectangle covers 2 pixels, giving 81 by 37.
+        ' + 8*2 = 35, and a 1x1 DrawRectangle covers 2 pixels, giving 82 by 37.
         Me.Height = 37
-        Me.Width = 81
+        Me.Width = 82
 
         ' Places the form at the bottom-right corner of the working area, measured from its height
         ' and width.

@@ -14,7 +14,7 @@ Public Class MainFormTests
         RunProgram(
             Sub(program, corner)
                 Dim shot = Capture(corner)
-                ' The gaps between cells fall on their own column and row, so the watch is 81 by 37 and
+                ' The gaps between cells fall on their own column and row, so the watch is 82 by 37 and
                 ' ends at the working area's corner.
                 Assert.True(shot.GetPixel(13, 0).GetBrightness() > 0.7 AndAlso shot.GetPixel(0, 18).GetBrightness() > 0.7)
             End Sub)
@@ -109,7 +109,7 @@ Public Class MainFormTests
     ' bottom-right corner of the working area.
     Private Sub RunProgram(test As Action(Of Process, Point))
         Dim area = Screen.PrimaryScreen.WorkingArea
-        Dim corner As New Point(area.Right - 81, area.Bottom - 37)
+        Dim corner As New Point(area.Right - 82, area.Bottom - 37)
         Using program = Process.Start(New ProcessStartInfo("mono", """" & GetType(MainForm).Assembly.Location & """") With {.UseShellExecute = False})
             Try
                 Assert.True(ShowsNow(corner, AddressOf ReadDigits, Function(t) Format(t, "yyMMddHHmmss"), 20))
@@ -159,7 +159,7 @@ Public Class MainFormTests
 
     ' Takes the watch's decimal size: in binary it grows a pixel past the screen's bottom.
     Private Function Capture(corner As Point) As Bitmap
-        Dim shot As New Bitmap(81, 37)
+        Dim shot As New Bitmap(82, 37)
         Using g = Graphics.FromImage(shot)
             g.CopyFromScreen(corner, Point.Empty, shot.Size)
         End Using
