@@ -64,10 +64,10 @@ Public Class MainForm
         Me.Height = 37
         Me.Width = 82
 
-        ' Places the form at the bottom-right corner of the working area, measured from its height
-        ' and width.
-        Me.Top = System.Windows.Forms.Screen.GetWorkingArea(Me).Height - Me.Height
-        Me.Left = System.Windows.Forms.Screen.GetWorkingArea(Me).Width - Me.Width
+        ' Places the form at the bottom-right corner of the working area, measured from its bottom
+        ' and right edges.
+        Me.Top = System.Windows.Forms.Screen.GetWorkingArea(Me).Bottom - Me.Height
+        Me.Left = System.Windows.Forms.Screen.GetWorkingArea(Me).Right - Me.Width
 
         'タイマーの間隔指定
         Timer1.Interval = 500
