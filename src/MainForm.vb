@@ -112,15 +112,16 @@ Public Class MainForm
         Dim minute As String
         Dim second As String
 
+        ' One reading of the clock for every field, so a tick across midnight shows one moment.
+        Dim currentTime As Date = Now
 
+        year = DecToStr(CInt(Format(currentTime, "yy")), Stat)
+        month = DecToStr(currentTime.Month, Stat)
+        day = DecToStr(currentTime.Day, Stat)
 
-        year = DecToStr(CInt(Format(Now, "yy")), Stat)
-        month = DecToStr(Now.Month, Stat)
-        day = DecToStr(Now.Day, Stat)
-
-        hour = DecToStr(Now.Hour, Stat)
-        minute = DecToStr(Now.Minute, Stat)
-        second = DecToStr(Now.Second, Stat)
+        hour = DecToStr(currentTime.Hour, Stat)
+        minute = DecToStr(currentTime.Minute, Stat)
+        second = DecToStr(currentTime.Second, Stat)
 
 
         ' Decimal and hex give 12 characters (yymmdd then hhmmss) and binary gives 36 (six 6-bit
