@@ -145,7 +145,7 @@ Public Class MainForm
                     For x2 = 0 To 5
                         i = 1
                         Text = UCase(Mid(ViewText, x2 + y2 * 6 + 1, 1))
-                        If Text >= CStr(0) AndAlso Text <= CStr(9) Then
+                        If Text >= "0" AndAlso Text <= "9" Then
                             d = CInt(Val(Mid$(ViewText, x2 + y2 * 6 + 1, 1)))
                         ElseIf Text = "A" Then
                             d = 10
